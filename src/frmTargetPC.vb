@@ -121,11 +121,11 @@ Public Class frmTargetPC
 
         Try
 
-            ReDim clsEnv.Fields.Shot_Name(-1)
-            ReDim clsEnv.Fields.Shot_Addr(-1)
-            ReDim clsEnv.Fields.Shot_Port(-1)
-            ReDim clsEnv.Fields.Shot_Disp(-1)
-            ReDim clsEnv.Fields.Shot_Fcus(-1)
+            Dim Shot_Name(-1) As String
+            Dim Shot_Addr(-1) As String
+            Dim Shot_Port(-1) As Integer
+            Dim Shot_Disp(-1) As Boolean
+            Dim Shot_Fcus(-1) As Long
 
             Dim icnt As Integer = 0
             'データグリッドビューの行をフィールド変数にセットする
@@ -143,18 +143,23 @@ Public Class frmTargetPC
                     dgvList.Rows(ir).Cells(3).Value = "" & False
                 End If
                 If dgvList.Rows(ir).Cells(1).Value <> "" AndAlso dgvList.Rows(ir).Cells(2).Value <> "" Then
-                    ReDim Preserve clsEnv.Fields.Shot_Name(UBound(clsEnv.Fields.Shot_Name) + 1)
-                    ReDim Preserve clsEnv.Fields.Shot_Addr(UBound(clsEnv.Fields.Shot_Addr) + 1)
-                    ReDim Preserve clsEnv.Fields.Shot_Port(UBound(clsEnv.Fields.Shot_Port) + 1)
-                    ReDim Preserve clsEnv.Fields.Shot_Disp(UBound(clsEnv.Fields.Shot_Disp) + 1)
-                    ReDim Preserve clsEnv.Fields.Shot_Fcus(UBound(clsEnv.Fields.Shot_Fcus) + 1)
-                    clsEnv.Fields.Shot_Name(icnt) = CStr(dgvList.Rows(ir).Cells(0).Value)
-                    clsEnv.Fields.Shot_Addr(icnt) = CStr(dgvList.Rows(ir).Cells(1).Value)
-                    clsEnv.Fields.Shot_Port(icnt) = CInt(Val(dgvList.Rows(ir).Cells(2).Value))
-                    clsEnv.Fields.Shot_Disp(icnt) = CBool(dgvList.Rows(ir).Cells(3).Value)
+                    ReDim Preserve Shot_Name(UBound(Shot_Name) + 1)
+                    ReDim Preserve Shot_Addr(UBound(Shot_Addr) + 1)
+                    ReDim Preserve Shot_Port(UBound(Shot_Port) + 1)
+                    ReDim Preserve Shot_Disp(UBound(Shot_Disp) + 1)
+                    ReDim Preserve Shot_Fcus(UBound(Shot_Fcus) + 1)
+                    Shot_Name(icnt) = CStr(dgvList.Rows(ir).Cells(0).Value)
+                    Shot_Addr(icnt) = CStr(dgvList.Rows(ir).Cells(1).Value)
+                    Shot_Port(icnt) = CInt(Val(dgvList.Rows(ir).Cells(2).Value))
+                    Shot_Disp(icnt) = CBool(dgvList.Rows(ir).Cells(3).Value)
                     icnt = icnt + 1
                 End If
             Next
+            clsEnv.Fields.Shot_Name = Shot_Name
+            clsEnv.Fields.Shot_Addr = Shot_Addr
+            clsEnv.Fields.Shot_Port = Shot_Port
+            clsEnv.Fields.Shot_Disp = Shot_Disp
+            clsEnv.Fields.Shot_Fcus = Shot_Fcus
             '環境変数のシリアライズ
             clsEnv.serialize()
 

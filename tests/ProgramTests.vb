@@ -63,6 +63,8 @@ Public Class ProgramTests
         Dim restored As Rectangle
 
         RunMain(Sub(f)
+                    ' The dialog's own loop may hand frmMain over again: it closes once the dialog has returned.
+                    If seen.Count > 0 AndAlso f.Name = "frmMain" Then Return
                     seen.Add(f.Name)
                     If seen.Count = 1 Then
                         restored = f.Bounds
