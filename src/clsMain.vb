@@ -51,7 +51,7 @@ Public Class clsMain
     '**************************************************
     'システムエラー処理
     '**************************************************
-    Private Shared Sub SystemError(ByVal funcnm As String, ByVal ex As Exception)
+    Friend Shared Sub SystemError(ByVal funcnm As String, ByVal ex As Exception)
         SystemError(funcnm, ex, True)
     End Sub
     Private Shared Sub SystemError(ByVal funcnm As String, ByVal ex As Exception, ByVal dsp As Boolean)

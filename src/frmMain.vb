@@ -29,7 +29,7 @@ Public Class frmMain
             If ws = FormWindowState.Maximized Then Me.WindowState = ws
 
         Catch ex As Exception
-            SystemError(cname & "." & mname, ex)
+            clsMain.SystemError(cname & "." & mname, ex)
         End Try
 
     End Sub
@@ -46,7 +46,7 @@ Public Class frmMain
             FormInfo.SaveFromSize(Me.Name, Me.Left, Me.Top, Me.Width, Me.Height, Me.WindowState)
 
         Catch ex As Exception
-            SystemError(cname & "." & mname, ex)
+            clsMain.SystemError(cname & "." & mname, ex)
         End Try
 
     End Sub
@@ -65,25 +65,7 @@ Public Class frmMain
             End Using
 
         Catch ex As Exception
-            SystemError(cname & "." & mname, ex)
-        End Try
-
-    End Sub
-
-    ''' <summary>
-    ''' システムエラー処理を行う
-    ''' </summary>
-    Private Sub SystemError(ByVal funcnm As String, ByVal ex As Exception)
-
-        Try
-            'ログファイル出力
-            WriteTraceLog(funcnm, ex)
-
-            'メッセージ表示
-            MessageBox.Show("<System Error>" & vbCrLf & funcnm & "  " & vbCrLf & vbCrLf & ex.Message, _
-                clsMain.ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-        Catch exx As Exception
+            clsMain.SystemError(cname & "." & mname, ex)
         End Try
 
     End Sub
