@@ -70,7 +70,7 @@ Public Class clsFormInfo
         '自身が属しているモジュールのフルパスを取得
         Dim filePath As String = AppDomain.CurrentDomain.BaseDirectory
         'ファイル名
-        Dim Filename As String = filePath & FLD_SETTINGS & "\" & "FormInfo_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
+        Dim Filename As String = filePath & FLD_SETTINGS & "\" & FIL_SETTINGS & "_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
         ' FormName becomes part of the file name, so characters not allowed in file names make
         ' the save fail silently, as does a folder without write access.
         Try
@@ -134,7 +134,7 @@ Public Class clsFormInfo
         '自身が属しているモジュールのフルパスを取得
         Dim filePath As String = AppDomain.CurrentDomain.BaseDirectory
         'ファイル名
-        Dim Filename As String = filePath & FLD_SETTINGS & "\" & "FormInfo_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
+        Dim Filename As String = filePath & FLD_SETTINGS & "\" & FIL_SETTINGS & "_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
         ' A missing file makes the reader constructor throw; the outer catch leaves Fields
         ' unchanged.
         Try
@@ -227,7 +227,7 @@ Public Class clsFormInfo2
         '自身が属しているモジュールのフルパスを取得
         Dim filePath As String = AppDomain.CurrentDomain.BaseDirectory
         'ファイル名
-        Dim Filename As String = filePath & FLD_SETTINGS & "\" & "FormInfo_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
+        Dim Filename As String = filePath & FLD_SETTINGS & "\" & FIL_SETTINGS & "_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
         Try
             'ディレクトリが存在しない場合は作成する
             If Directory.Exists(filePath & FLD_SETTINGS) = False Then
@@ -283,7 +283,7 @@ Public Class clsFormInfo2
         '自身が属しているモジュールのフルパスを取得
         Dim filePath As String = AppDomain.CurrentDomain.BaseDirectory
         'ファイル名
-        Dim Filename As String = filePath & FLD_SETTINGS & "\" & "FormInfo_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
+        Dim Filename As String = filePath & FLD_SETTINGS & "\" & FIL_SETTINGS & "_" & System.Reflection.Assembly.GetEntryAssembly().GetName().Name & "_" & FormName & ".xml"
         Try
             'XMLファイルを取得
             Dim objXMLreader As New System.IO.StreamReader(Filename, System.Text.Encoding.Default)
